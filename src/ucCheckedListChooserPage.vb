@@ -1,0 +1,3 @@
+Public Class ucCheckedListChooserPage
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ucFinishPage
+
+End Class

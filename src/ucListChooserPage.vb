@@ -1,0 +1,3 @@
+Public Class ucListChooserPage
+
+End Class

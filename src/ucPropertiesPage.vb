@@ -1,0 +1,3 @@
+Public Class ucPropertiesPage
+
+End Class
