@@ -158,7 +158,7 @@ Public Class frmFileSharingWizard
             filesText = Await m_SelectedService.SendFilesAsync()
 
             Dim filesTextSyralor As New StringBuilder("Finished successfully:" & vbCrLf & vbCrLf)
-            pageFinish.txtFinisfh.Text = filesText
+            pageFinish.txtFinish.Text = filesText
             [Next]()
 
             ' The file list is cleared before saving so the kept service carries its settings but

@@ -4,22 +4,22 @@ Partial Class ucFinishPage
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.txtFinisfh = New DevExpress.XtraEditors.MemoEdit()
+        Me.txtFinish = New DevExpress.XtraEditors.MemoEdit()
         Me.SuspendLayout()
         '
-        'txtFinisfh
+        'txtFinish
         '
-        Me.txtFinisfh.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.txtFinisfh.ReadOnly = True
-        Me.txtFinisfh.Name = "txtFinisfh"
+        Me.txtFinish.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.txtFinish.ReadOnly = True
+        Me.txtFinish.Name = "txtFinish"
         '
         'ucFinishPage
         '
-        Me.Controls.Add(Me.txtFinisfh)
+        Me.Controls.Add(Me.txtFinish)
         Me.Name = "ucFinishPage"
         Me.ResumeLayout(False)
 
     End Sub
 
-    Friend WithEvents txtFinisfh As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents txtFinish As DevExpress.XtraEditors.MemoEdit
 End Class

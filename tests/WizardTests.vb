@@ -155,7 +155,7 @@ Public Class WizardTests
         IO.File.OpenWrite(pipe).Close()
         WaitFor(Function() TypeOf Page(wizard) Is ucFinishPage)
         Assert.Equal({"a.txt", "c.txt"}, Directory.GetFiles(folder).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
-        Assert.Contains(Path.Combine(folder, "c.txt"), DirectCast(Page(wizard), ucFinishPage).txtFinisfh.Text)
+        Assert.Contains(Path.Combine(folder, "c.txt"), DirectCast(Page(wizard), ucFinishPage).txtFinish.Text)
     End Sub
 
     <Fact>
@@ -206,7 +206,7 @@ Public Class WizardTests
         zip.Archive = Path.Combine(dir, "a.zip")
         Click(wizard, "Start")
         WaitFor(Function() TypeOf Page(wizard) Is ucFinishPage)
-        Assert.Contains(Path.Combine(dir, "a.txt"), DirectCast(Page(wizard), ucFinishPage).txtFinisfh.Text)
+        Assert.Contains(Path.Combine(dir, "a.txt"), DirectCast(Page(wizard), ucFinishPage).txtFinish.Text)
 
         Dim again = Open({NewFile("b.txt")}, wizard.PersistentState)
         Click(again, "Next")
